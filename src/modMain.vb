@@ -124,7 +124,7 @@ Module modMain
 
         ' Row 5 holds only a main boss image, because the final boss is created with vStage as its
         ' row. Regular enemies use GetEntryEnemy, which never returns 5.
-        hEnemy(5, 7) = ELoad("M\MAINBOSS-g.bmp")
+        hEnemy(5, 7) = ELoad("m\MAINBOSS-g.bmp")
 
         hItem = ELoad("m\item.bmp")
 
