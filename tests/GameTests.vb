@@ -34,13 +34,12 @@ Public Class GameTests
         Dim vOpened As Boolean = False
         Dim vTimer As New Timer With {.Interval = 50}
         AddHandler vTimer.Tick, Sub()
-                                    Dim vConfig As frmConfig = Application.OpenForms.OfType(Of frmConfig)().FirstOrDefault()
-                                    If vConfig Is Nothing Then Exit Sub
                                     vTimer.Stop()
-                                    vOpened = True
+                                    Dim vConfig As frmConfig = Application.OpenForms.OfType(Of frmConfig)().FirstOrDefault()
+                                    vOpened = vConfig IsNot Nothing
                                     Release(Keys.Return)
                                     Press(Keys.Space)
-                                    vConfig.btnCancel.PerformClick()
+                                    If vOpened Then vConfig.btnCancel.PerformClick()
                                 End Sub
         vTimer.Start()
         Press(Keys.Return)
