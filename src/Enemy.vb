@@ -204,7 +204,7 @@ Public Class Enemy
                 fOut = 1
             End If
 
-            If tY < 0 And fMoveType = 4 Then
+            If tY < 0 And fEnemyType = 0 Then
                 fOut = 1
             End If
 

@@ -28,8 +28,8 @@ Module modMain
                 ' Body returns -1 to quit, 1 when a stage is cleared, 2 on game over, and 3 to go
                 ' back to the title.
                 pRet = Body()
-                ' ObjectClear empties only the pools. oFighter is not touched, so HP and weapon
-                ' levels carry into the next stage, and only Title creates a new fighter.
+                ' ObjectClear empties the pools and the explosions. oFighter is not touched, so HP
+                ' and weapon levels carry into the next stage, and only Title creates a new fighter.
                 ObjectClear()
                 If pRet = -1 Or pRet = 2 Then
                     If pRet = 2 Then
@@ -202,10 +202,11 @@ Module modMain
         Loop
         DX.DeleteGraph(pImage)
 
-        ' A new game always starts at stage 1 with score 0. Hard starts at loop 2, and vLoop stays
-        ' within 1 to 3, the same range as the aDiffData entries.
+        ' A new game always starts at stage 1 with score 0 and the full wave interval. Hard starts
+        ' at loop 2, and vLoop stays within 1 to 3, the same range as the aDiffData entries.
         vStage = 1
         vScore = 0
+        vZakoPopCntPts = 0
         If cEasyFlag = 2 Then
             vLoop = 2
         Else
@@ -237,7 +238,7 @@ Module modMain
 
         Dim pItemPopCnt As Integer
         ' This counter fades the screen from 255 down to 0, one step per frame. The loop exits
-        ' only after the fade ends, about 255 frames.
+        ' only after the fade ends, about 255 frames, and the fighter's explosion with it.
         Dim pOidasyou As Integer
         Dim pEndFlag As Integer
         ' Despite the name, this counts frames, not milliseconds. It stops at 99999.
@@ -270,7 +271,7 @@ Module modMain
             If pOidasyou > 0 Then
                 DX.SetDrawBright(pOidasyou, pOidasyou, pOidasyou)
                 pOidasyou -= 1
-            ElseIf pEndFlag = 1 Then
+            ElseIf pEndFlag = 1 And oSelfBomb Is Nothing Then
                 Exit Do
             End If
 
@@ -369,7 +370,8 @@ Module modMain
                                 pObjNum_J = oEnemy(pCnt).GetX() + oEnemy(pCnt).GetW() / 2
                                 pObjNum_i = oEnemy(pCnt).GetY() + oEnemy(pCnt).GetW() / 2
                                 ' Destroying a type 2 enemy ends the stage with result 1, once
-                                ' this explosion finishes.
+                                ' this explosion finishes, unless the fighter's explosion has made
+                                ' it a game over.
                                 oBigBomb = New BigBomb(pObjNum_J, pObjNum_i)
                             Else
                                 EMPlay(hSBomb, 1)
@@ -563,7 +565,7 @@ Module modMain
                     oBigBomb = Nothing
                     pOidasyou = 255
                     pEndFlag = 1
-                    pRet = 1
+                    If pRet <> 2 Then pRet = 1
                 End If
             End If
 
@@ -746,6 +748,8 @@ Module modMain
         For i = 0 To 99
             oBomb(i) = Nothing
         Next
+        oSelfBomb = Nothing
+        oBigBomb = Nothing
 
     End Sub
 

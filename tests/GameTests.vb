@@ -115,6 +115,26 @@ Public Class GameTests
         Press(Keys.Escape)
         GameOver()
         Release(Keys.Escape)
+
+        ' Destroyed while the boss's big explosion still plays: still game over, not a clear.
+        NewGame(DIFF_NORMAL)
+        oBigBomb = New BigBomb(320, 100)
+        oEnemy(0) = New Enemy(1, 6, 290, 420, 0, 0)
+        Assert.Equal(2, Body())
+    End Sub
+
+    <Fact>
+    Public Sub NewGameLeavesNothingOfTheLastRun()
+        ' Back to the title while both explosions play, after four cleared stages.
+        NewGame(DIFF_NORMAL)
+        vZakoPopCntPts = 20
+        oSelfBomb = New Bomb(320, 448)
+        oBigBomb = New BigBomb(320, 100)
+        Assert.Equal(3, OneFrame())
+        NewGame(DIFF_NORMAL)
+        Assert.Null(oSelfBomb)
+        Assert.Null(oBigBomb)
+        Assert.Equal(0, vZakoPopCntPts)
     End Sub
 
     <Fact>

@@ -79,6 +79,19 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub SmallEnemyPastTheTopEdgeIsOut()
+        NewGame(DIFF_NORMAL)
+        ' A type 2 enemy turns and heads for the top edge.
+        Dim vEnemy As New Enemy(1, 2, 300, 100, 0, 0)
+        vEnemy.Turn()
+        vEnemy.SetMovePower(300, 0)
+        For i As Integer = 1 To 40
+            vEnemy.Move()
+        Next
+        Assert.Equal(1, vEnemy.GetOut())
+    End Sub
+
+    <Fact>
     Public Sub EnemiesFireTheirPatterns()
         NewGame(DIFF_NORMAL)
         Dim vMidBoss As New Enemy(1, 5, 200, 100, 1, 0)
