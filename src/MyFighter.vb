@@ -27,7 +27,7 @@ Public Class MyFighter
         DX.GetGraphSize(Val.hFighter, Wid, Hig)
         SetSize(Wid, Hig)
         fHP = 3
-        fNowArm = 0 'multishot
+        fNowArm = MULTI_SHOT
         For I = 0 To 1
             fArmLv(I) = 1
         Next
@@ -43,7 +43,7 @@ Public Class MyFighter
         Dim LR As Integer
 
         'RapidŐ›’č
-        If fNowArm = 0 Then
+        If fNowArm = MULTI_SHOT Then
             RepTime = 1
         Else
             RepTime = 2
@@ -63,12 +63,12 @@ Public Class MyFighter
         '‹ts
         MoveX = 0
         MoveY = 0
-        If (LR And DX.PAD_INPUT_UP) <> 0 Then MoveY = 0 - 4
+        If (LR And DX.PAD_INPUT_UP) <> 0 Then MoveY = -MY_SPEED
         ' If up and down are held together the ship moves down, because the later test overwrites
         ' the first; left with right moves right. Diagonal moves are 4 on each axis.
-        If (LR And DX.PAD_INPUT_DOWN) <> 0 Then MoveY = 4
-        If (LR And DX.PAD_INPUT_LEFT) <> 0 Then MoveX = 0 - 4
-        If (LR And DX.PAD_INPUT_RIGHT) <> 0 Then MoveX = 4
+        If (LR And DX.PAD_INPUT_DOWN) <> 0 Then MoveY = MY_SPEED
+        If (LR And DX.PAD_INPUT_LEFT) <> 0 Then MoveX = -MY_SPEED
+        If (LR And DX.PAD_INPUT_RIGHT) <> 0 Then MoveX = MY_SPEED
 
 
         '–ˇŤ­’e
@@ -123,28 +123,28 @@ Public Class MyFighter
     Public Sub DispAtari()
         ' Draws the 6 by 6 box centred on the ship that the enemy and bullet checks use as the
         ' hitbox.
-        Dim WIdeal As Double, WjdealH As Double
-        Dim WIni As Double, WInj As Double
-        WIdeal = GetX() + GetW() / 2 - 3
-        WjdealH = GetY() + GetH() / 2 - 3
-        WIni = WIdeal + 6
-        WInj = WjdealH + 6
-        DX.DrawBox(WIdeal, WjdealH, WIni, WInj, DX.GetColor(0, 0, 255), 1)
+        Dim WX1 As Double, WY1 As Double
+        Dim WX2 As Double, WY2 As Double
+        WX1 = GetX() + GetW() / 2 - 3
+        WY1 = GetY() + GetH() / 2 - 3
+        WX2 = WX1 + 6
+        WY2 = WY1 + 6
+        DX.DrawBox(WX1, WY1, WX2, WY2, DX.GetColor(0, 0, 255), 1)
     End Sub
 
     'check hit enemy to myfighter
     Public Function CheckHitToEnemy() As Integer
         ' Returns the index of the first enemy touching the core hitbox, or -1. It always returns
         ' -1 while invincible. At most one enemy counts per call.
-        Dim WIdeal As Double, WjdealH As Double, WwdealW As Double, WhdealH As Double
-        Dim WIni As Double, WInj As Double, WwniW As Double, WhniH As Double
+        Dim WX As Double, WY As Double, WW As Double, WH As Double
+        Dim WTX As Double, WTY As Double, WTW As Double, WTH As Double
         Dim Idx As Integer, Ret As Integer
 
 
-        WIdeal = GetX() + GetW() / 2 - 3
-        WjdealH = GetY() + GetH() / 2 - 3
-        WwdealW = 6
-        WhdealH = 6
+        WX = GetX() + GetW() / 2 - 3
+        WY = GetY() + GetH() / 2 - 3
+        WW = 6
+        WH = 6
         Ret = -1
         If (fMuteki > 0) Then
             CheckHitToEnemy = -1
@@ -153,17 +153,17 @@ Public Class MyFighter
 
         For Idx = 0 To ENEMIES_MAX - 1
             If (oEnemy(Idx) IsNot Nothing) Then
-                WIni = oEnemy(Idx).GetX()
-                WInj = oEnemy(Idx).GetY()
-                WwniW = oEnemy(Idx).GetW()
-                WhniH = oEnemy(Idx).GetH()
+                WTX = oEnemy(Idx).GetX()
+                WTY = oEnemy(Idx).GetY()
+                WTW = oEnemy(Idx).GetW()
+                WTH = oEnemy(Idx).GetH()
                 ' Comparisons are strict, so boxes that only touch do not hit. Boxes starting at
                 ' the same coordinate do not hit either: core x 100 and enemy x 100 fail both
                 ' tests.
-                If (((WIdeal > WIni) And (WIdeal < WIni + WwniW)) Or
-                    ((WIni > WIdeal) And (WIni < WIdeal + WwdealW))) Then
-                    If (((WjdealH > WInj) And (WjdealH < WInj + WhniH)) Or
-                        ((WInj > WjdealH) And (WInj < WjdealH + WhdealH))) Then
+                If (((WX > WTX) And (WX < WTX + WTW)) Or
+                    ((WTX > WX) And (WTX < WX + WW))) Then
+                    If (((WY > WTY) And (WY < WTY + WTH)) Or
+                        ((WTY > WY) And (WTY < WY + WH))) Then
                         ' Small enemies cost 1 HP. Any other class costs 100, which is above the 5
                         ' HP cap and ends the run. Either case resets the multiplier.
                         If (oEnemy(Idx).GetEnemyType() = ENEMY_ZAKO) Then
@@ -185,14 +185,14 @@ Public Class MyFighter
     '’e‚Ć‚Ě“–‚˝‚č”»–Ą
     Public Function CheckHitToBallet() As Integer
         ' Same core-hitbox test, against bullets. Normal bullets cost 1 HP and all others cost 2.
-        Dim WIdeal As Double, WjdealH As Double, WwdealW As Double, WhdealH As Double
-        Dim WIni As Double, WInj As Double, WwniW As Double, WhniH As Double
+        Dim WX As Double, WY As Double, WW As Double, WH As Double
+        Dim WTX As Double, WTY As Double, WTW As Double, WTH As Double
         Dim Idx As Integer, Ret As Integer
 
-        WIdeal = GetX() + GetW() / 2 - 3
-        WjdealH = GetY() + GetH() / 2 - 3
-        WwdealW = 6
-        WhdealH = 6
+        WX = GetX() + GetW() / 2 - 3
+        WY = GetY() + GetH() / 2 - 3
+        WW = 6
+        WH = 6
         Ret = -1
         If (fMuteki > 0) Then
             CheckHitToBallet = -1
@@ -201,14 +201,14 @@ Public Class MyFighter
 
         For Idx = 0 To BALLETS_MAX - 1
             If (oBallet(Idx) IsNot Nothing) Then
-                WIni = oBallet(Idx).GetX()
-                WInj = oBallet(Idx).GetY()
-                WwniW = oBallet(Idx).GetW()
-                WhniH = oBallet(Idx).GetH()
-                If (((WIdeal > WIni) And (WIdeal < WIni + WwniW)) Or
-                    ((WIni > WIdeal) And (WIni < WIdeal + WwdealW))) Then
-                    If (((WjdealH > WInj) And (WjdealH < WInj + WhniH)) Or
-                        ((WInj > WjdealH) And (WInj < WjdealH + WhdealH))) Then
+                WTX = oBallet(Idx).GetX()
+                WTY = oBallet(Idx).GetY()
+                WTW = oBallet(Idx).GetW()
+                WTH = oBallet(Idx).GetH()
+                If (((WX > WTX) And (WX < WTX + WTW)) Or
+                    ((WTX > WX) And (WTX < WX + WW))) Then
+                    If (((WY > WTY) And (WY < WTY + WTH)) Or
+                        ((WTY > WY) And (WTY < WY + WH))) Then
                         If (oBallet(Idx).GetBalletType() = BALLET_G_NORMAL) Then
                             Damage(1)
                             vBai = 1
@@ -229,26 +229,26 @@ Public Class MyFighter
     Public Function CheckHitToItem() As Integer
         ' Items use the whole sprite box rather than the core, and they are collected even while
         ' invincible.
-        Dim WIdeal As Double, WjdealH As Double, WhniW As Double, WwniH As Double
-        Dim WIni As Double, WInj As Double, WwdealW As Double, WhdealH As Double
+        Dim WX As Double, WY As Double, WW As Double, WH As Double
+        Dim WTX As Double, WTY As Double, WTW As Double, WTH As Double
         Dim Idx As Integer, Ret As Integer
 
-        WIdeal = GetX()
-        WjdealH = GetY()
-        WwdealW = GetW()
-        WhdealH = GetH()
+        WX = GetX()
+        WY = GetY()
+        WW = GetW()
+        WH = GetH()
         Ret = -1
 
         For Idx = 0 To ITEMS_MAX - 1
             If (oItem(Idx) IsNot Nothing) Then
-                WIni = oItem(Idx).GetX()
-                WInj = oItem(Idx).GetY()
-                WhniW = oItem(Idx).GetW()
-                WwniH = oItem(Idx).GetH()
-                If (((WIdeal > WIni) And (WIdeal < WIni + WhniW)) Or
-                    ((WIni > WIdeal) And (WIni < WIdeal + WwdealW))) Then
-                    If (((WjdealH > WInj) And (WjdealH < WInj + WwniH)) Or
-                        ((WInj > WjdealH) And (WInj < WjdealH + WhdealH))) Then
+                WTX = oItem(Idx).GetX()
+                WTY = oItem(Idx).GetY()
+                WTW = oItem(Idx).GetW()
+                WTH = oItem(Idx).GetH()
+                If (((WX > WTX) And (WX < WTX + WTW)) Or
+                    ((WTX > WX) And (WTX < WX + WW))) Then
+                    If (((WY > WTY) And (WY < WTY + WTH)) Or
+                        ((WTY > WY) And (WTY < WY + WH))) Then
                         PowerUp()
                         Ret = Idx
                         Exit For
@@ -284,15 +284,15 @@ Public Class MyFighter
     End Function
 
     Public Sub FireBase()
-        If (fNowArm = 0) Then
+        If (fNowArm = MULTI_SHOT) Then
             FireMulti()
-        ElseIf (fNowArm = 1) Then
+        ElseIf (fNowArm = LASER) Then
             FireLaser()
         End If
     End Sub
 
     Public Sub FireMulti()
-        Dim WIdeal As Double, WjdealH As Double, WitdealH As Double
+        Dim WX As Double, WY As Double, WDeg As Double
         ' 270 is the same straight-up angle the laser uses. The last two entries fire backwards.
         Dim DegTbl() As Double = {270, 225, 315, 45, 135}
         ' Levels 1, 2 and 3 fire 1, 3 and 5 shots. Entry 0 is never used because levels stay at 1
@@ -303,20 +303,20 @@ Public Class MyFighter
 
         EMPlay(hSShot, DX.DX_PLAYTYPE_BACK)
         For Idx = 0 To LvTbl(fArmLv(0)) - 1
-            WitdealH = DegTbl(Idx)
+            WDeg = DegTbl(Idx)
             ' Each shot takes the first free oShot slot. If all slots are full, the rest are
             ' dropped, though the sound has already played.
             For Idy = 0 To SHOTS_MAX - 1
                 If (oShot(Idy) Is Nothing) Then
-                    WIdeal = GetX() + GetW() / 2 - 2
+                    WX = GetX() + GetW() / 2 - 2
                     ' Backward shots start at the ship's lower edge instead of above it.
                     If (Idx >= 3) Then
-                        WjdealH = GetY() + GetH()
+                        WY = GetY() + GetH()
                     Else
-                        WjdealH = GetY() - 10
+                        WY = GetY() - 10
                     End If
                     oShot(Idy) = New Shot(MULTI_SHOT,
-                                          WIdeal, WjdealH, WitdealH)
+                                          WX, WY, WDeg)
                     Exit For
                 End If
             Next
@@ -324,7 +324,7 @@ Public Class MyFighter
     End Sub
 
     Public Sub FireLaser()
-        Dim WIdeal As Double, WjdealH As Double
+        Dim WX As Double, WY As Double
         ' Offsets from the ship's centre. Level 3 gives five parallel lasers up to 15 either side.
         Dim PosX() As Double = {0, -8, +8, -15, 15}
         Dim LvTbl() As Integer = {0, 1, 3, 5}
@@ -332,12 +332,12 @@ Public Class MyFighter
 
         EMPlay(hSPlayerLaser, DX.DX_PLAYTYPE_BACK)
         For Idx = 0 To LvTbl(fArmLv(1)) - 1
-            WIdeal = GetX() + GetW() / 2 + PosX(Idx) - 2
-            WjdealH = GetY() - 15
+            WX = GetX() + GetW() / 2 + PosX(Idx) - 2
+            WY = GetY() - 15
             For Idy = 0 To SHOTS_MAX - 1
                 If (oShot(Idy) Is Nothing) Then
                     oShot(Idy) = New Shot(LASER,
-                                          WIdeal, WjdealH, 270)
+                                          WX, WY, 270)
                     Exit For
                 End If
             Next
@@ -366,7 +366,7 @@ Public Class MyFighter
         If (fHP >= 5) Then fHP = 5
         For Idx = 0 To 1
             fArmLv(Idx) += 1
-            If (fArmLv(Idx) > 3) Then fArmLv(Idx) = (3)
+            If (fArmLv(Idx) > 3) Then fArmLv(Idx) = 3
         Next
     End Sub
 
