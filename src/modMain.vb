@@ -241,15 +241,15 @@ Module modMain
         ' only after the fade ends, about 255 frames, and the fighter's explosion with it.
         Dim pOidasyou As Integer
         Dim pEndFlag As Integer
-        ' Despite the name, this counts frames, not milliseconds. It stops at 99999.
-        Dim pTimeCnt_1ms As Integer
+        ' This counts frames. It stops at 99999.
+        Dim pFrameCnt As Integer
         Dim pGTimeCnt As Integer
 
         Dim pTimeCntSub As Integer
-        Dim pRegaType As Integer
-        Dim pBossPop As Integer
         Dim pMoveType As Integer
-        Dim tmpNum As Integer
+        Dim pCharaType As Integer
+        Dim pCanShot As Integer
+        Dim pFirstMidBoss As Integer
 
         Dim pTimeOut As Integer
 
@@ -259,7 +259,7 @@ Module modMain
         pEndFlag = 0
         pGTimeCnt = 0
         pTimeCntSub = 0
-        pTimeCnt_1ms = 0
+        pFrameCnt = 0
 
         EMPlay(hSBGM, 3)
 
@@ -291,7 +291,7 @@ Module modMain
                 If oFighter.GetMuteki() = 1 Then
                     ' While GetMuteki returns 1, the fighter is drawn only on even frames, which
                     ' makes it blink.
-                    If pTimeCnt_1ms Mod 2 = 0 Then
+                    If pFrameCnt Mod 2 = 0 Then
                         oFighter.DrawBase(hFighter)
                         If cAtariFlag = 1 Then oFighter.DispAtari()
                     End If
@@ -388,22 +388,22 @@ Module modMain
             vZakoPopCnt -= 1
             ' Waves stop after frame 7000, so the field can clear before the final boss at frame
             ' 7200.
-            If vZakoPopCnt <= 0 And pTimeCnt_1ms < 7000 Then
+            If vZakoPopCnt <= 0 And pFrameCnt < 7000 Then
                 pTimeCntSub += 1
                 If pTimeCntSub >= 999 Then pTimeCntSub = 999
-                pBossPop = GetEntryEnemy()
+                pCharaType = GetEntryEnemy()
                 ' The first three waves use only types 1 and 2. Later waves use the weighted
                 ' table.
                 If pTimeCntSub > 3 Then
-                    pRegaType = pEntryType(DX.GetRand(6))
+                    pMoveType = pEntryType(DX.GetRand(6))
                 Else
-                    pRegaType = DX.GetRand(2) + 1
+                    pMoveType = DX.GetRand(2) + 1
                 End If
                 pObjNum_J = 0
                 For pCnt = 0 To 2
                     ' Type 4 enemies pick the top (y 0) or bottom (y 448) edge, separately for
                     ' each of the three enemies.
-                    If pRegaType = 4 Then
+                    If pMoveType = 4 Then
                         If DX.GetRand(1) = 0 Then
                             pObjNum_i = 0
                         Else
@@ -413,19 +413,19 @@ Module modMain
                         pObjNum_i = 0
                     End If
                     If cEasyFlag = 1 Then
-                        ' On easy, move type 1 has a 1 in 4 chance. Otherwise it is 50/50.
+                        ' On easy, pCanShot is 1 with a 1 in 4 chance. Otherwise it is 50/50.
                         If DX.GetRand(3) = 0 Then
-                            pMoveType = 1
+                            pCanShot = 1
                         Else
-                            pMoveType = 0
+                            pCanShot = 0
                         End If
                     Else
-                        pMoveType = DX.GetRand(1)
+                        pCanShot = DX.GetRand(1)
                     End If
                     For pObjNum = 0 To 99
                         If oEnemy(pObjNum) Is Nothing Then
                             ' When all 100 slots are full, the enemy is skipped without notice.
-                            oEnemy(pObjNum) = New Enemy(pBossPop, pRegaType, 160 + DX.GetRand(289), pObjNum_i, pMoveType, pObjNum_J)
+                            oEnemy(pObjNum) = New Enemy(pCharaType, pMoveType, 160 + DX.GetRand(289), pObjNum_i, pCanShot, pObjNum_J)
                             Exit For
                         End If
                     Next
@@ -433,38 +433,38 @@ Module modMain
                 Pop_Counter_Reset()
             End If
 
-            pTimeCnt_1ms += 1
-            If pTimeCnt_1ms > 99999 Then pTimeCnt_1ms = 99999
+            pFrameCnt += 1
+            If pFrameCnt > 99999 Then pFrameCnt = 99999
 
             ' Mid-bosses appear at frames 1800, 3600 and 5400, which is 30 s apart at 60 fps.
-            If pTimeCnt_1ms = 1800 Or pTimeCnt_1ms = 3600 Or pTimeCnt_1ms = 5400 Then
-                pBossPop = GetEntryEnemy()
-                If pTimeCnt_1ms = 1800 Then
+            If pFrameCnt = 1800 Or pFrameCnt = 3600 Or pFrameCnt = 5400 Then
+                pCharaType = GetEntryEnemy()
+                If pFrameCnt = 1800 Then
                     If DX.GetRand(1) = 0 Then
-                        tmpNum = 6
+                        pFirstMidBoss = 6
                     Else
-                        tmpNum = 5
+                        pFirstMidBoss = 5
                     End If
-                    pRegaType = tmpNum
+                    pMoveType = pFirstMidBoss
                 End If
-                If pTimeCnt_1ms = 3600 Then
-                    ' tmpNum keeps its value from frame 1800 because it is local to the whole Body
-                    ' call. The second mid-boss is always the other type.
-                    If tmpNum = 6 Then
-                        pRegaType = 5
+                If pFrameCnt = 3600 Then
+                    ' pFirstMidBoss keeps its value from frame 1800 because it is local to the whole
+                    ' Body call. The second mid-boss is always the other type.
+                    If pFirstMidBoss = 6 Then
+                        pMoveType = 5
                     Else
-                        pRegaType = 6
+                        pMoveType = 6
                     End If
                 End If
-                If pTimeCnt_1ms = 5400 Then
+                If pFrameCnt = 5400 Then
                     If DX.GetRand(1) = 0 Then
-                        pRegaType = 6
+                        pMoveType = 6
                     Else
-                        pRegaType = 5
+                        pMoveType = 5
                     End If
                 End If
                 ' Type 5 mid-bosses come as a pair, and type 6 comes alone.
-                If pRegaType = 5 Then
+                If pMoveType = 5 Then
                     pObjNum_J = 1
                 Else
                     pObjNum_J = 0
@@ -472,17 +472,17 @@ Module modMain
                 For pObjNum_i = 0 To pObjNum_J
                     For pCnt = 0 To 99
                         If oEnemy(pCnt) Is Nothing Then
-                            oEnemy(pCnt) = New Enemy(pBossPop, pRegaType, 160 + DX.GetRand(191), -156, 1, 0)
+                            oEnemy(pCnt) = New Enemy(pCharaType, pMoveType, 160 + DX.GetRand(191), -156, 1, 0)
                             Exit For
                         End If
                     Next
                 Next
             End If
 
-            If pTimeCnt_1ms = 7200 Then
+            If pFrameCnt = 7200 Then
                 For pCnt = 0 To 99
                     If oEnemy(pCnt) Is Nothing Then
-                        pBossPop = GetEntryEnemy()
+                        pCharaType = GetEntryEnemy()
                         oEnemy(pCnt) = New Enemy(vStage, 7, 320 - (pDispX(vStage) / 2), -160, 1, 0)
                         Exit For
                     End If
@@ -505,7 +505,7 @@ Module modMain
             pItemPopCnt -= 1
             If pItemPopCnt <= 0 Then
                 pItemPopCnt = 3000
-                If pTimeCnt_1ms < 7000 Then
+                If pFrameCnt < 7000 Then
                     pObjNum_J = 160 + DX.GetRand(303)
                     For pCnt = 0 To 49
                         If oItem(pCnt) Is Nothing Then
@@ -758,7 +758,7 @@ Module modMain
         Dim pCnt As Integer
         ' Colour index equals the HP slot, so GetHP must not exceed 5.
         Dim pColor_HP(5) As UInteger
-        Dim pRisTime As Integer
+        Dim pBoxX As Integer
         Dim pBuf As String
 
         pColor_HP(1) = DX.GetColor(255, 0, 0)
@@ -779,8 +779,8 @@ Module modMain
             If oFighter IsNot Nothing Then
                 For pCnt = 1 To oFighter.GetHP()
                     ' Each HP point is a 20-pixel box, starting at x 0.
-                    pRisTime = (pCnt - 1) * 20
-                    DX.DrawBox(pRisTime, 210, pRisTime + 20, 230, pColor_HP(pCnt), 1)
+                    pBoxX = (pCnt - 1) * 20
+                    DX.DrawBox(pBoxX, 210, pBoxX + 20, 230, pColor_HP(pCnt), 1)
                 Next
             End If
 
