@@ -31,12 +31,12 @@ Module modMain
                 ' ObjectClear empties the pools and the explosions. oFighter is not touched, so HP
                 ' and weapon levels carry into the next stage, and only Title creates a new fighter.
                 ObjectClear()
-                If pRet = -1 Or pRet = 2 Then
-                    If pRet = 2 Then
+                If pRet = -1 Or pRet = STATE_GAMEOVER Then
+                    If pRet = STATE_GAMEOVER Then
                         GameOver()
                     End If
                     Exit Do
-                ElseIf pRet = 1 Then 'I̍s
+                ElseIf pRet = STATE_CLEAR Then 'I̍s
                     vStage += 1
                     ' Each cleared stage shortens the wave interval by 5 frames. See
                     ' Pop_Counter_Reset.
@@ -45,13 +45,13 @@ Module modMain
                         GameClear()
                         ' On easy the run ends after stage 5. Other difficulties start again at
                         ' stage 1 with vLoop raised, up to a cap of 3.
-                        If cEasyFlag = 1 Then Exit Do
+                        If cEasyFlag = DIFF_EASY Then Exit Do
 
                         vLoop += 1
                         If vLoop > 3 Then vLoop = 3
                         vStage = 1
                     End If
-                ElseIf pRet = 3 Then
+                ElseIf pRet = STATE_RETURN Then
                     Exit Do
                 End If
             Loop
@@ -207,7 +207,7 @@ Module modMain
         vStage = 1
         vScore = 0
         vZakoPopCntPts = 0
-        If cEasyFlag = 2 Then
+        If cEasyFlag = DIFF_HARD Then
             vLoop = 2
         Else
             vLoop = 1
@@ -306,7 +306,7 @@ Module modMain
                 pObjNum = oFighter.CheckHitToEnemy()
                 If pObjNum <> -1 Then
                     ' Contact removes only type 0 enemies. Other types survive a collision.
-                    If oEnemy(pObjNum).GetEnemyType() = 0 Then
+                    If oEnemy(pObjNum).GetEnemyType() = ENEMY_ZAKO Then
                         oEnemy(pObjNum) = Nothing
                     End If
                 End If
@@ -334,7 +334,7 @@ Module modMain
 
             End If
 
-            For pCnt = 0 To 99
+            For pCnt = 0 To SHOTS_MAX - 1
                 If oShot(pCnt) IsNot Nothing Then
                     oShot(pCnt).Move()
                     If oShot(pCnt).GetOut() = 1 Then
@@ -345,18 +345,18 @@ Module modMain
                 End If
             Next
 
-            For pCnt = 0 To 99
+            For pCnt = 0 To ENEMIES_MAX - 1
                 If oEnemy(pCnt) IsNot Nothing Then
                     pObjNum = oEnemy(pCnt).CheckHit()
                     If pObjNum <> -1 Then
                         ' A type 0 shot is always used up. Other shots pass through type 0 enemies
                         ' but are removed by any other enemy type.
-                        If oShot(pObjNum).GetShotType() = 0 Or oEnemy(pCnt).GetEnemyType() <> 0 Then
+                        If oShot(pObjNum).GetShotType() = MULTI_SHOT Or oEnemy(pCnt).GetEnemyType() <> ENEMY_ZAKO Then
                             oShot(pObjNum) = Nothing
                         End If
                         If oEnemy(pCnt).GetBreak() = 1 Then
 
-                            If oEnemy(pCnt).GetEnemyType() = 0 Then
+                            If oEnemy(pCnt).GetEnemyType() = ENEMY_ZAKO Then
                                 ' Only type 0 enemies get the vBai multiplier.
                                 vScore += oEnemy(pCnt).GetScore() * vBai
                             Else
@@ -365,7 +365,7 @@ Module modMain
 
                             UpdateHiscore()
 
-                            If oEnemy(pCnt).GetEnemyType() = 2 Then
+                            If oEnemy(pCnt).GetEnemyType() = ENEMY_MAINBOSS Then
                                 EMPlay(hSBigBomb, 1)
                                 pObjNum_J = oEnemy(pCnt).GetX() + oEnemy(pCnt).GetW() / 2
                                 pObjNum_i = oEnemy(pCnt).GetY() + oEnemy(pCnt).GetW() / 2
@@ -412,7 +412,7 @@ Module modMain
                     Else
                         pObjNum_i = 0
                     End If
-                    If cEasyFlag = 1 Then
+                    If cEasyFlag = DIFF_EASY Then
                         ' On easy, pCanShot is 1 with a 1 in 4 chance. Otherwise it is 50/50.
                         If DX.GetRand(3) = 0 Then
                             pCanShot = 1
@@ -422,7 +422,7 @@ Module modMain
                     Else
                         pCanShot = DX.GetRand(1)
                     End If
-                    For pObjNum = 0 To 99
+                    For pObjNum = 0 To ENEMIES_MAX - 1
                         If oEnemy(pObjNum) Is Nothing Then
                             ' When all 100 slots are full, the enemy is skipped without notice.
                             oEnemy(pObjNum) = New Enemy(pCharaType, pMoveType, 160 + DX.GetRand(289), pObjNum_i, pCanShot, pObjNum_J)
@@ -470,7 +470,7 @@ Module modMain
                     pObjNum_J = 0
                 End If
                 For pObjNum_i = 0 To pObjNum_J
-                    For pCnt = 0 To 99
+                    For pCnt = 0 To ENEMIES_MAX - 1
                         If oEnemy(pCnt) Is Nothing Then
                             oEnemy(pCnt) = New Enemy(pCharaType, pMoveType, 160 + DX.GetRand(191), -156, 1, 0)
                             Exit For
@@ -480,7 +480,7 @@ Module modMain
             End If
 
             If pFrameCnt = 7200 Then
-                For pCnt = 0 To 99
+                For pCnt = 0 To ENEMIES_MAX - 1
                     If oEnemy(pCnt) Is Nothing Then
                         pCharaType = GetEntryEnemy()
                         oEnemy(pCnt) = New Enemy(vStage, 7, 320 - (pDispX(vStage) / 2), -160, 1, 0)
@@ -489,7 +489,7 @@ Module modMain
                 Next
             End If
 
-            For pCnt = 0 To 99
+            For pCnt = 0 To ENEMIES_MAX - 1
                 If oEnemy(pCnt) IsNot Nothing Then
                     oEnemy(pCnt).Move()
                     If oEnemy(pCnt).GetOut() = 1 Then
@@ -507,7 +507,7 @@ Module modMain
                 pItemPopCnt = 3000
                 If pFrameCnt < 7000 Then
                     pObjNum_J = 160 + DX.GetRand(303)
-                    For pCnt = 0 To 49
+                    For pCnt = 0 To ITEMS_MAX - 1
                         If oItem(pCnt) Is Nothing Then
                             oItem(pCnt) = New Item(pObjNum_J, 0)
                             Exit For
@@ -516,7 +516,7 @@ Module modMain
                 End If
             End If
 
-            For pCnt = 0 To 199
+            For pCnt = 0 To BALLETS_MAX - 1
                 If oBallet(pCnt) IsNot Nothing Then
                     oBallet(pCnt).Move()
                     If oBallet(pCnt).GetOut() = 1 Then
@@ -527,7 +527,7 @@ Module modMain
                 End If
             Next
 
-            For pCnt = 0 To 49
+            For pCnt = 0 To ITEMS_MAX - 1
                 If oItem(pCnt) IsNot Nothing Then
                     oItem(pCnt).Move()
                     If oItem(pCnt).GetOut() = 1 Then
@@ -540,7 +540,7 @@ Module modMain
 
             ' Draw order sets layering, so explosions are drawn over shots, enemies, bullets and
             ' items.
-            For pCnt = 0 To 99
+            For pCnt = 0 To BOMBS_MAX - 1
                 If oBomb(pCnt) IsNot Nothing Then
                     oBomb(pCnt).DrawEx()
                     If oBomb(pCnt).GetErase() = 1 Then oBomb(pCnt) = Nothing
@@ -555,7 +555,7 @@ Module modMain
                     ' over.
                     pOidasyou = 255
                     pEndFlag = 1
-                    pRet = 2
+                    pRet = STATE_GAMEOVER
                 End If
             End If
 
@@ -565,7 +565,7 @@ Module modMain
                     oBigBomb = Nothing
                     pOidasyou = 255
                     pEndFlag = 1
-                    If pRet <> 2 Then pRet = 1
+                    If pRet <> STATE_GAMEOVER Then pRet = STATE_CLEAR
                 End If
             End If
 
@@ -580,7 +580,7 @@ Module modMain
             End If
 
             If EInKey(28) = 1 Then
-                pRet = 3
+                pRet = STATE_RETURN
                 Exit Do
             End If
             If EInKey(1) = 1 Then
@@ -689,7 +689,7 @@ Module modMain
 
         Dim pCnt As Integer
 
-        For pCnt = 0 To 99
+        For pCnt = 0 To BOMBS_MAX - 1
             If oBomb(pCnt) Is Nothing Then
                 oBomb(pCnt) = New Bomb(pX, pY)
                 Exit For
@@ -717,7 +717,7 @@ Module modMain
 
         Dim pCnt As Integer
 
-        For pCnt = 0 To 49
+        For pCnt = 0 To ITEMS_MAX - 1
             If oItem(pCnt) Is Nothing Then
                 oItem(pCnt) = New Item(pX, pY)
                 Exit For
@@ -730,22 +730,22 @@ Module modMain
 
         Dim i As Integer
 
-        For i = 0 To 99
+        For i = 0 To ENEMIES_MAX - 1
             oEnemy(i) = Nothing
         Next
-        For i = 0 To 199
+        For i = 0 To BALLETS_MAX - 1
             oBallet(i) = Nothing
         Next
 
-        For i = 0 To 49
+        For i = 0 To ITEMS_MAX - 1
             oItem(i) = Nothing
         Next
 
-        For i = 0 To 99
+        For i = 0 To SHOTS_MAX - 1
             oShot(i) = Nothing
         Next
 
-        For i = 0 To 99
+        For i = 0 To BOMBS_MAX - 1
             oBomb(i) = Nothing
         Next
         oSelfBomb = Nothing
@@ -799,11 +799,11 @@ Module modMain
 
             If cNonWaitFlag = 1 Then EWrite(485, 270, "NON-WAIT", DX.GetColor(255, 255, 255))
             Select Case cEasyFlag
-                Case 1
+                Case DIFF_EASY
                     pBuf = "EASY"
-                Case 0
+                Case DIFF_NORMAL
                     pBuf = "NORMAL"
-                Case 2
+                Case DIFF_HARD
                     pBuf = "HARD"
             End Select
             EWrite(485, 310, pBuf, DX.GetColor(255, 255, 255))
@@ -824,7 +824,7 @@ Module modMain
         Dim pCnt As Integer
 
         pCnt = 0
-        For i = 0 To 199
+        For i = 0 To BALLETS_MAX - 1
             If oBallet(i) IsNot Nothing Then
                 pCnt += 1
             End If
