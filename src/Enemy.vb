@@ -59,7 +59,7 @@ Public Class Enemy
         ' On easy, mid-boss and boss HP is halved; small enemies are unaffected. For example, with
         ' a difficulty HP of 3, a mid-boss gets 30 * 3 / 2 = 45, and the Double result is rounded
         ' into the Integer field.
-        If cEasyFlag = 1 Then
+        If cEasyFlag = DIFF_EASY Then
             vHPMode = 2
         Else
             vHPMode = 1
@@ -69,13 +69,13 @@ Public Class Enemy
 
             ' Small enemies score 10 per move type, so a type 3 enemy is worth 30.
             Case 1 To 4
-                fEnemyType = 0
+                fEnemyType = ENEMY_ZAKO
                 fHP = 1 * aDiffData(vLoop).HP
                 fScore = fMoveType * 10
 
 
             Case 5, 6
-                fEnemyType = 1
+                fEnemyType = ENEMY_MIDBOSS
                 ' GetRand(n) returns 0 to n, so the mid-boss stops somewhere between y 150 and
                 ' 300.
                 vMidBossTY = 150 + GetRand(150)
@@ -83,7 +83,7 @@ Public Class Enemy
                 fScore = 200
 
             Case 7
-                fEnemyType = 2
+                fEnemyType = ENEMY_MAINBOSS
                 fHP = 600 * aDiffData(vLoop).HP / vHPMode
                 fScore = 1000
 
@@ -177,7 +177,7 @@ Public Class Enemy
         tH = GetH()
 
         ' Only small enemies turn on the timer. Mid-bosses turn on their y position instead.
-        If vTime <= 0 And fEnemyType = 0 Then
+        If vTime <= 0 And fEnemyType = ENEMY_ZAKO Then
 
             Turn()
 
@@ -197,14 +197,14 @@ Public Class Enemy
 
         End If
 
-        If fEnemyType = 0 Or fEnemyType = 1 Then
+        If fEnemyType = ENEMY_ZAKO Or fEnemyType = ENEMY_MIDBOSS Then
 
             ' Touching any edge counts as leaving the field, not only leaving it completely.
             If tX < 160 Or tX + tW > 480 Then
                 fOut = 1
             End If
 
-            If tY < 0 And fEnemyType = 0 Then
+            If tY < 0 And fEnemyType = ENEMY_ZAKO Then
                 fOut = 1
             End If
 
@@ -335,7 +335,7 @@ Public Class Enemy
 
             i = i + 1
 
-        Loop Until i > 99
+        Loop Until i > SHOTS_MAX - 1
 
         CheckHit = aRet
 
@@ -541,7 +541,7 @@ Public Class Enemy
 
         tRand = GetRand(30)
 
-        If fEnemyType = 2 Then
+        If fEnemyType = ENEMY_MAINBOSS Then
 
             If vStage = 2 Then
                 vFireCnt = 30
@@ -567,16 +567,16 @@ Public Class Enemy
         ' CheckHit.
         If oFighter IsNot Nothing = True Then
             Select Case fEnemyType
-                Case 0    '雑魚
+                Case ENEMY_ZAKO    '雑魚
                     Attack_Zako()
-                Case 1    '中ボス
+                Case ENEMY_MIDBOSS    '中ボス
                     ' On easy, mid-bosses fire only the single small-enemy shot.
-                    If cEasyFlag = 1 Then
+                    If cEasyFlag = DIFF_EASY Then
                         Attack_Zako()
                     Else
                         Attack_MIDBOSS()
                     End If
-                Case 2    'ボス
+                Case ENEMY_MAINBOSS    'ボス
                     Attack_MAINBOSS()
                 Case Else
 
@@ -595,7 +595,7 @@ Public Class Enemy
             ' Each bullet takes the first free slot of the 200 in oBallet. When every slot is
             ' full, the shot is dropped silently.
             If oBallet(i) Is Nothing = True Then
-                oBallet(i) = New Iromono.Ballet(0,
+                oBallet(i) = New Iromono.Ballet(BALLET_AIM,
                                                 GetX() + GetW() / 2,
                                                 GetY() + GetH() / 2,
                                                 -1)
@@ -603,7 +603,7 @@ Public Class Enemy
             End If
             i = i + 1
 
-        Loop Until i > 199
+        Loop Until i > BALLETS_MAX - 1
 
     End Sub
 
@@ -651,7 +651,7 @@ Public Class Enemy
                 Shot_3WAY()
 
             Case 3
-                If cEasyFlag = 1 Then
+                If cEasyFlag = DIFF_EASY Then
                     Shot_3WAY()
                 Else
                     DoubleLaser()
@@ -687,7 +687,7 @@ Public Class Enemy
 
         ' Bullets fire from the four corners. On easy only the first two, the top corners, are
         ' used.
-        If cEasyFlag = 1 Then
+        If cEasyFlag = DIFF_EASY Then
             vMax = 1
         Else
             vMax = 3
@@ -701,13 +701,13 @@ Public Class Enemy
             Do
                 If oBallet(j) Is Nothing = True Then
 
-                    oBallet(j) = New Iromono.Ballet(0, aX(i), aY(i), -1)
+                    oBallet(j) = New Iromono.Ballet(BALLET_AIM, aX(i), aY(i), -1)
 
                     Exit Do
                 End If
                 j = j + 1
 
-            Loop Until j > 199
+            Loop Until j > BALLETS_MAX - 1
 
         Next
 
@@ -727,7 +727,7 @@ Public Class Enemy
 
             Case 4, 5
 
-                If cEasyFlag = 1 Then
+                If cEasyFlag = DIFF_EASY Then
                     Shot_3WAY()
                 Else
                     SingleReflectShot()
@@ -749,7 +749,7 @@ Public Class Enemy
         ' The five-step cycle is reflect shots on turns 0-1, lasers on 2-3, and the rain on 4.
         Select Case vAttackTurn
             Case 0, 1
-                If cEasyFlag = 1 Then
+                If cEasyFlag = DIFF_EASY Then
                     SingleReflectShot()
                 Else
                     DoubleReflectShot()
@@ -757,7 +757,7 @@ Public Class Enemy
 
             Case 2, 3
 
-                If cEasyFlag = 1 Then
+                If cEasyFlag = DIFF_EASY Then
                     DoubleLaser()
                 Else
                     TripleLaser()
@@ -787,14 +787,14 @@ Public Class Enemy
                 DoubleReflectShot()
 
             Case 3
-                If cEasyFlag = 1 Then
+                If cEasyFlag = DIFF_EASY Then
                     SingleReflectShot()
                 Else
                     DoubleReflectShot()
                 End If
 
             Case 4
-                If cEasyFlag = 1 Then
+                If cEasyFlag = DIFF_EASY Then
                     Shot_5WAY()
                 Else
                     TripleLaser()
@@ -840,7 +840,7 @@ Public Class Enemy
                 If oBallet(j) Is Nothing = True Then
 
                     oBallet(j) = New Iromono.Ballet(
-                    1,
+                    BALLET_ANGLE,
                     GetX() + GetW() / 2,
                     GetY() + GetH() / 2,
                     aDeg(i))
@@ -850,7 +850,7 @@ Public Class Enemy
 
                 j = j + 1
 
-            Loop Until j > 199
+            Loop Until j > BALLETS_MAX - 1
 
         Next
 
@@ -879,7 +879,7 @@ Public Class Enemy
 
                 If oBallet(j) Is Nothing = True Then
                     oBallet(j) = New Iromono.Ballet(
-                        1,
+                        BALLET_ANGLE,
                         GetX() + GetW() / 2,
                         GetY() + GetH() / 2,
                         aDeg(i))
@@ -888,7 +888,7 @@ Public Class Enemy
 
                 j = j + 1
 
-            Loop Until j > 199
+            Loop Until j > BALLETS_MAX - 1
 
         Next
 
@@ -919,7 +919,7 @@ Public Class Enemy
 
             If oBallet(j) Is Nothing = True Then
                 oBallet(j) = New Iromono.Ballet(
-                        3,
+                        BALLET_REFLECT,
                         GetX() + GetW() / 2 - 32,
                         GetY() + GetH(),
                         aDeg(i))
@@ -930,7 +930,7 @@ Public Class Enemy
 
             j = j + 1
 
-        Loop Until j > 199
+        Loop Until j > BALLETS_MAX - 1
 
     End Sub
 
@@ -955,7 +955,7 @@ Public Class Enemy
             Do
                 If oBallet(j) Is Nothing = True Then
                     oBallet(j) = New Iromono.Ballet(
-                        3,
+                        BALLET_REFLECT,
                         GetX() + GetW() / 2 - 32,
                         GetY() + GetH(),
                         aDeg(i))
@@ -965,7 +965,7 @@ Public Class Enemy
 
                 j = j + 1
 
-            Loop Until j > 199
+            Loop Until j > BALLETS_MAX - 1
         Next
 
     End Sub
@@ -992,7 +992,7 @@ Public Class Enemy
 
                 If oBallet(j) Is Nothing = True Then
                     oBallet(j) = New Iromono.Ballet(
-                            2,
+                            BALLET_LASER,
                             aX(i),
                             GetY() + GetH(),
                             -1)
@@ -1001,7 +1001,7 @@ Public Class Enemy
 
                 j = j + 1
 
-            Loop Until j > 199
+            Loop Until j > BALLETS_MAX - 1
 
         Next
 
@@ -1030,7 +1030,7 @@ Public Class Enemy
 
                 If oBallet(j) Is Nothing = True Then
                     oBallet(j) = New Iromono.Ballet(
-                            2,
+                            BALLET_LASER,
                             aX(i),
                             GetY() + GetH(),
                             -1)
@@ -1039,7 +1039,7 @@ Public Class Enemy
 
                 j = j + 1
 
-            Loop Until j > 199
+            Loop Until j > BALLETS_MAX - 1
 
         Next
     End Sub
@@ -1068,7 +1068,7 @@ Public Class Enemy
 
                 If oBallet(j) Is Nothing = True Then
                     oBallet(j) = New Iromono.Ballet(
-                            2,
+                            BALLET_LASER,
                             aX(i),
                             GetY() + GetH(),
                             -1)
@@ -1077,7 +1077,7 @@ Public Class Enemy
 
                 j = j + 1
 
-            Loop Until j > 199
+            Loop Until j > BALLETS_MAX - 1
 
         Next
     End Sub
@@ -1100,7 +1100,7 @@ Public Class Enemy
         Do
             If oBallet(j) Is Nothing = True Then
                 oBallet(j) = New Iromono.Ballet(
-                    0,
+                    BALLET_AIM,
                     GetX() + GetW() / 2,
                     GetY() + GetH(),
                     -1)
@@ -1109,7 +1109,7 @@ Public Class Enemy
 
             j = j + 1
 
-        Loop Until j > 199
+        Loop Until j > BALLETS_MAX - 1
 
         ' One call to this method uses up to 26 slots: 1 here, 5 in the 5-way, and 20 in the two
         ' loops below.
@@ -1126,7 +1126,7 @@ Public Class Enemy
             Do
                 If oBallet(j) Is Nothing = True Then
                     oBallet(j) = New Iromono.Ballet(
-                    1,
+                    BALLET_ANGLE,
                         aX,
                         GetY() + GetH(),
                         aDeg)
@@ -1136,7 +1136,7 @@ Public Class Enemy
 
                 j = j + 1
 
-            Loop Until j > 199
+            Loop Until j > BALLETS_MAX - 1
 
         Next
 
@@ -1149,7 +1149,7 @@ Public Class Enemy
             Do
                 If oBallet(j) Is Nothing = True Then
                     oBallet(j) = New Iromono.Ballet(
-                    1,
+                    BALLET_ANGLE,
                         aX,
                         GetY() + GetH(),
                         aDeg)
@@ -1159,7 +1159,7 @@ Public Class Enemy
 
                 j = j + 1
 
-            Loop Until j > 199
+            Loop Until j > BALLETS_MAX - 1
 
         Next
 
