@@ -13,9 +13,9 @@ Public Class Shot
                    ByVal pX As Double, ByVal pY As Double,
                    ByVal pAngle As Double)
         fShotType = pShotType
-        If (fShotType = 0) Then
+        If (fShotType = MULTI_SHOT) Then
             SetSize(5, 10)
-        ElseIf (fShotType = 1) Then
+        ElseIf (fShotType = LASER) Then
             SetSize(5, 15)
         End If
         SetXY(pX, pY)
@@ -58,7 +58,7 @@ Public Class Shot
         WRad = Radian(CInt(pAngle))
         fVX = Math.Cos(WRad) * SHOT_SPEED
         fVY = Math.Sin(WRad) * SHOT_SPEED
-        If (fShotType = 1) Then
+        If (fShotType = LASER) Then
             fVX *= 2
             fVY *= 2
         End If

@@ -18,7 +18,7 @@ Module modConst
     Public Const ITEMS_MAX As Integer = 50
 
     ''' <summary>
-    ''' These must match the shot types that Shot tests as 0 and 1 and the values of fNowArm.
+    ''' The shot types that Shot tests and the values of fNowArm.
     ''' </summary>
     Public Const MULTI_SHOT As Integer = 0
     Public Const LASER As Integer = 1
