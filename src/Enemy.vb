@@ -465,18 +465,14 @@ Public Class Enemy
 
         Dim tX As Double
         Dim tY As Double
-        Dim vX As Double
-        Dim vY As Double
         Dim dX As Double
         Dim dY As Double
         Dim dV As Double
 
         tX = GetX()
         tY = GetY()
-        vX = pTX
-        vY = pTY
-        dX = vX - tX
-        dY = vY - tY
+        dX = pTX - tX
+        dY = pTY - tY
         dV = Math.Sqrt(dX * dX + dY * dY)
         fVX = dX / dV * 3
         fVY = dY / dV * 3

@@ -123,13 +123,10 @@ Public Class MyFighter
     Public Sub DispAtari()
         ' Draws the 6 by 6 box centred on the ship that the enemy and bullet checks use as the
         ' hitbox.
-        Dim WX1 As Double, WY1 As Double
-        Dim WX2 As Double, WY2 As Double
-        WX1 = GetX() + GetW() / 2 - 3
-        WY1 = GetY() + GetH() / 2 - 3
-        WX2 = WX1 + 6
-        WY2 = WY1 + 6
-        DX.DrawBox(WX1, WY1, WX2, WY2, DX.GetColor(0, 0, 255), 1)
+        Dim WX As Double, WY As Double
+        WX = GetX() + GetW() / 2 - 3
+        WY = GetY() + GetH() / 2 - 3
+        DX.DrawBox(WX, WY, WX + 6, WY + 6, DX.GetColor(0, 0, 255), 1)
     End Sub
 
     'check hit enemy to myfighter

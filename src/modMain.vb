@@ -375,9 +375,7 @@ Module modMain
                                 oBigBomb = New BigBomb(pObjNum_J, pObjNum_i)
                             Else
                                 EMPlay(hSBomb, 1)
-                                pObjNum_J = oEnemy(pCnt).GetX()
-                                pObjNum_i = oEnemy(pCnt).GetY()
-                                MakeBomb(pObjNum_J, pObjNum_i)
+                                MakeBomb(oEnemy(pCnt).GetX(), oEnemy(pCnt).GetY())
                             End If
                             oEnemy(pCnt) = Nothing
                         End If
