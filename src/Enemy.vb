@@ -904,7 +904,7 @@ Public Class Enemy
         aDeg(1) = 25
 
         ' The sound plays even when no slot is free.
-        Call EMPlay(hSReflect, 1)
+        Call EMPlay(hSReflect, DX_PLAYTYPE_BACK)
 
         j = 0
 
@@ -945,7 +945,7 @@ Public Class Enemy
         For i = 0 To 1
 
             ' The sound plays once per bullet, so twice per call.
-            Call EMPlay(hSReflect, 1)
+            Call EMPlay(hSReflect, DX_PLAYTYPE_BACK)
             j = 0
 
             Do
@@ -980,7 +980,7 @@ Public Class Enemy
         ' The -5 keeps the right-hand laser within the enemy's width.
         aX(1) = GetX() + GetW() - 5
 
-        Call EMPlay(hSEnemyLaser, 1)
+        Call EMPlay(hSEnemyLaser, DX_PLAYTYPE_BACK)
 
         For i = 0 To 1
             j = 0
@@ -1017,7 +1017,7 @@ Public Class Enemy
         aX(1) = GetX() + GetW() / 2
         aX(2) = GetX() + GetW() - 5
 
-        Call EMPlay(hSEnemyLaser, 1)
+        Call EMPlay(hSEnemyLaser, DX_PLAYTYPE_BACK)
 
 
         For i = 0 To 2
@@ -1056,7 +1056,7 @@ Public Class Enemy
             aX(i) = GetX() + i * 18
         Next
 
-        Call EMPlay(hSEnemyLaser, 1)
+        Call EMPlay(hSEnemyLaser, DX_PLAYTYPE_BACK)
 
         For i = 0 To 9
             j = 0

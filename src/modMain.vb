@@ -366,7 +366,7 @@ Module modMain
                             UpdateHiscore()
 
                             If oEnemy(pCnt).GetEnemyType() = ENEMY_MAINBOSS Then
-                                EMPlay(hSBigBomb, 1)
+                                EMPlay(hSBigBomb, DX.DX_PLAYTYPE_BACK)
                                 pObjNum_J = oEnemy(pCnt).GetX() + oEnemy(pCnt).GetW() / 2
                                 pObjNum_i = oEnemy(pCnt).GetY() + oEnemy(pCnt).GetW() / 2
                                 ' Destroying a type 2 enemy ends the stage with result 1, once
@@ -374,7 +374,7 @@ Module modMain
                                 ' it a game over.
                                 oBigBomb = New BigBomb(pObjNum_J, pObjNum_i)
                             Else
-                                EMPlay(hSBomb, 1)
+                                EMPlay(hSBomb, DX.DX_PLAYTYPE_BACK)
                                 MakeBomb(oEnemy(pCnt).GetX(), oEnemy(pCnt).GetY())
                             End If
                             oEnemy(pCnt) = Nothing
@@ -611,7 +611,7 @@ Module modMain
         pSound = EMLoad("m\success.mp3")
         ' Shows for 300 frames, about 5 s, unless key 1 is pressed or a quit message arrives.
         pCnt = 300
-        EMPlay(pSound, 1)
+        EMPlay(pSound, DX.DX_PLAYTYPE_BACK)
 
         Do
             pTimeOut = DX.GetNowCount()
@@ -644,7 +644,7 @@ Module modMain
         pSound = EMLoad("m\gameover.mp3")
         ' Shows for 1020 frames, about 17 s, unless skipped.
         pCnt = 1020
-        EMPlay(pSound, 1)
+        EMPlay(pSound, DX.DX_PLAYTYPE_BACK)
 
         Do
             pTimeOut = DX.GetNowCount()
